@@ -134,7 +134,7 @@ Public Class Form1
         RealTagOff = tagstart + &H20 + (tagcount * 12)
         realtagcount = Load4Hex(tagstart + 24)
         endtagoFf = RealTagOff + (realtagcount * 16)
-        ReDim TagTag(realtagcount - 1), TagID(realtagcount - 1), TagOffset(realtagcount - 1), TagMetaSize(realtagcount - 1), tagnames(realtagcount - 1)
+        ReDim TagTag(realtagcount - 1), Me.TagID(realtagcount - 1), Me.TagOffset(realtagcount - 1), TagMetaSize(realtagcount - 1), tagnames(realtagcount - 1)
         ' Each tag entry holds the class at +0, a value at +4, a pointer at +8 and a size at +12.
         ' The +8 pointer minus magic goes into TagOffset and the +4 value into TagID.
         For rtagcount = RealTagOff To endtagoFf - 1 Step 16
@@ -159,9 +159,9 @@ Public Class Form1
                 fakehaloloop += 1
             Loop
             TagTag(cardinalloop) = tagclass
-            TagID(cardinalloop) = tagoffset
+            Me.TagID(cardinalloop) = tagoffset
             tagnames(cardinalloop) = sometag
-            TagOffset(cardinalloop) = tagid
+            Me.TagOffset(cardinalloop) = tagid
             TagMetaSize(cardinalloop) = tagmetaend
             sometag = ""
             cardinalloop += 1
@@ -422,8 +422,10 @@ Public Class Form1
             reader.BaseStream.Close()
             reader.Close()
             ' 0L matches the Long items added above. An Integer 0 would not equal a boxed Long and
-            ' would select nothing.
+            ' would select nothing. When the previous map also showed entry 0, the selection fires
+            ' no TextChanged, so it is called here to show this map's entry 0.
             Combo1.SelectedItem = 0L
+            Combo1_TextChanged(Combo1, EventArgs.Empty)
         End If
     End Sub
     ''' <summary>
