@@ -668,8 +668,8 @@ kil:
         gh.Write(amounty)
         Dim i As Long
         For i = 0 To Combo1.Items.Count - 1
-            ' Selecting item i fires TextChanged, which fills the boxes read below.
-            Combo1.SelectedItem = i
+            ' Selecting list position i fires TextChanged, which fills the boxes read below.
+            Combo1.SelectedIndex = i
             Dim x As Single = TextBox5.Text
             Dim y As Single = TextBox2.Text
             Dim z As Single = TextBox3.Text
@@ -691,17 +691,17 @@ kil:
         If amounty = Combo1.Items.Count Then
             Dim i As Long
             For i = 0 To Combo1.Items.Count - 1
-                ' Selecting first lets TextChanged load this entry's trigger, team and bind.
-                ' Setting X, Y, Z afterwards keeps them from being overwritten, and writey then
-                ' writes all fields back.
-                Combo1.SelectedItem = i
+                ' Selecting list position i first lets TextChanged load its entry's trigger, team
+                ' and bind. Setting X, Y, Z afterwards keeps them from being overwritten, and writey
+                ' then writes all fields back to the entry shown.
+                Combo1.SelectedIndex = i
                 Dim x As Single = gh.ReadSingle
                 Dim y As Single = gh.ReadSingle
                 Dim z As Single = gh.ReadSingle
                 TextBox5.Text = x
                 TextBox2.Text = y
                 TextBox3.Text = z
-                writey(i)
+                writey(Combo1.Text)
             Next
         Else
             MsgBox("Trigger Amount Not Equal.", 16, "Error")
