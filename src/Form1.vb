@@ -274,22 +274,21 @@ Public Class Form1
         WholeBin = Strings.Right(WholeBin, Len(WholeBin) - zeros)
         Dim crap
         crap = WholeBin & "." & decpart
-        ' crap is a binary string read as a decimal number, so its scientific exponent counts the
-        ' whole bits after the leading 1. With no "+" exponent, 0 is used.
+        ' crap is a binary string read as a decimal number, so its scientific exponent, "+" or "-",
+        ' is the power of 2 of the leading 1: ".01" gives "1.00E-02". With no 1 bit the value is 0,
+        ' and -127 makes its exponent field 0.
         Dim FinalNum = Format(crap, "Scientific")
-        If InStr(FinalNum, "+") Then
-            Dim [async] = Split(FinalNum, "+")
+        If InStr(crap, "1") Then
+            Dim [async] = Split(FinalNum, "E")
             FinalNum = [async](1)
         Else
-            FinalNum = 0
+            FinalNum = -127
         End If
         Dim cde = ConvertToBin(FinalNum + 127)
         Dim MantBin = Replace(crap, ".", "")
-        ' The leading 1 is implicit in the format and is dropped before the 23 stored bits are
-        ' taken.
-        If Strings.Left(MantBin, 1) = "1" Then
-            MantBin = Strings.Right(MantBin, Len(MantBin) - 1)
-        End If
+        ' The leading 1 is implicit in the format, so it and the zeros before it are dropped before
+        ' the 23 stored bits are taken.
+        MantBin = Mid(MantBin, InStr(MantBin, "1") + 1)
         Dim MantBin2
         MantBin2 = Strings.Left(MantBin & "000000000000000000000000", 23)
 
