@@ -1,5 +1,5 @@
 ''' <summary>
-''' Drives the real Form1 as a user does, on maps laid out as in shared/PROJECT.md: a matg tag, then
+''' Drives the real Form1 as a user does, on small maps made here: a matg tag, then
 ''' the scnr tag, whose entries start at 0x1400 and are followed by 0xCD bytes up to 0x1800.
 ''' </summary>
 Public Class Form1Tests
