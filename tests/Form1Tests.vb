@@ -22,6 +22,18 @@ Public Class Form1Tests
         Array.Copy(bytes, 0, data, offset, bytes.Length)
     End Sub
 
+    ''' <summary>Writes an entry's X, Y, Z, type, team and bind at offset entry.</summary>
+    Private Shared Sub PutEntry(data As Byte(), entry As Integer, x As Single, y As Single, z As Single, type As Short, team As Short, bind As Short)
+        Put(data, entry, x) : Put(data, entry + 4, y) : Put(data, entry + 8, z)
+        Put(data, entry + &H10, type) : Put(data, entry + &H12, team) : Put(data, entry + &H14, bind)
+    End Sub
+
+    ''' <summary>Types the values into the boxes, as a user does: X, Y, Z, type, team, bind.</summary>
+    Private Sub Fill(ParamArray values As String())
+        form.TextBox5.Text = values(0) : form.TextBox2.Text = values(1) : form.TextBox3.Text = values(2)
+        form.TextBox4.Text = values(3) : form.TextBox7.Text = values(4) : form.TextBox6.Text = values(5)
+    End Sub
+
     ''' <summary>Entry i gets X = i + 0.5, Y = -i - 1.25, Z = 10 * i, types(i), team i and bind 100 + i.</summary>
     Private Shared Function MakeMap(ParamArray types As Short()) As String
         Dim map(&H17FF) As Byte
@@ -34,8 +46,7 @@ Public Class Form1Tests
         Put(map, &H1200 + 280, types.Length) : Put(map, &H1200 + 284, &H1400 + Magic)
         For i = 0 To types.Length - 1
             Dim entry = &H1400 + i * 32
-            Put(map, entry, i + 0.5F) : Put(map, entry + 4, -i - 1.25F) : Put(map, entry + 8, 10.0F * i)
-            Put(map, entry + &H10, types(i)) : Put(map, entry + &H12, CShort(i)) : Put(map, entry + &H14, CShort(100 + i))
+            PutEntry(map, entry, i + 0.5F, -i - 1.25F, 10.0F * i, types(i), CShort(i), CShort(100 + i))
             Put(map, entry + &H18, -1)
         Next
         For i = &H1400 + types.Length * 32 To map.Length - 1
@@ -106,11 +117,9 @@ Public Class Form1Tests
         Dim map = MakeMap(7, 0, 8, 11)
         Dim expected = Open(map)
         form.Combo1.SelectedIndex = 2
-        form.TextBox5.Text = "1.5" : form.TextBox2.Text = "-2" : form.TextBox3.Text = "3"
-        form.TextBox4.Text = "7" : form.TextBox7.Text = "5" : form.TextBox6.Text = "42"
+        Fill("1.5", "-2", "3", "7", "5", "42")
         Click(form.SaveCurrentToolStripMenuItem)
-        Put(expected, &H1440, 1.5F) : Put(expected, &H1444, -2.0F) : Put(expected, &H1448, 3.0F)
-        Put(expected, &H1450, 7S) : Put(expected, &H1452, 5S) : Put(expected, &H1454, 42S)
+        PutEntry(expected, &H1440, 1.5F, -2.0F, 3.0F, 7S, 5S, 42S)
         Assert.Equal(expected, IO.File.ReadAllBytes(map))
     End Sub
 
@@ -119,8 +128,7 @@ Public Class Form1Tests
         Dim map = MakeMap(7, 0, 8, 11)
         Dim before = Open(map)
         form.Combo1.SelectedIndex = 1
-        form.TextBox5.Text = "-8.5" : form.TextBox2.Text = "5.5" : form.TextBox3.Text = "0"
-        form.TextBox4.Text = "8" : form.TextBox7.Text = "1" : form.TextBox6.Text = "9"
+        Fill("-8.5", "5.5", "0", "8", "1", "9")
         Assert.Empty(Click(form.AddChunksToolStripMenuItem))
         Assert.Equal(before, IO.File.ReadAllBytes(map))
 
@@ -133,8 +141,7 @@ Public Class Form1Tests
         Array.Copy(before, &H1400, expected, &H1800, 128)
         For copy = &H1880 To &H18A0 Step 32
             Array.Copy(before, &H1420, expected, copy, 32)
-            Put(expected, copy, -8.5F) : Put(expected, copy + 4, 5.5F) : Put(expected, copy + 8, 0.0F)
-            Put(expected, copy + &H10, 8S) : Put(expected, copy + &H12, 1S) : Put(expected, copy + &H14, 9S)
+            PutEntry(expected, copy, -8.5F, 5.5F, 0.0F, 8S, 1S, 9S)
         Next
         For i = expected.Length - &H380 To expected.Length - 1
             expected(i) = &HCD
