@@ -450,8 +450,9 @@ Public Class Form1
     Dim newarray(31) As Byte
     ''' <summary>
     ''' Grows the file by 0x10000 bytes and moves the entry block to the old end. TextBox1 copies of
-    ''' the selected entry, carrying the form's values, follow it. Errors are ignored and later
-    ''' steps still run.
+    ''' the selected entry, carrying the form's values, follow it. An error before the writing starts,
+    ''' such as a box that does not convert, is shown and nothing is written. Later errors are
+    ''' ignored and later steps still run.
     ''' </summary>
     Private Sub AddChunksToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddChunksToolStripMenuItem.Click
         If TextBox1.Text = "" Then Exit Sub
@@ -482,6 +483,15 @@ Public Class Form1
         Dim h1 As Short = CShort(TextBox4.Text)
         Dim h2 As Short = CShort(TextBox6.Text)
         Dim h3 As Short = CShort(TextBox7.Text)
+        ' A box that does not convert would put zeros or old values into the copies, so nothing is
+        ' written.
+        If Err.Number <> 0 Then
+            reader.Close()
+            writer.Close()
+            reader2.Close()
+            MsgBox(Err.Description, 16, "Error")
+            Exit Sub
+        End If
 
         ' Entry layout: X, Y, Z singles at 0x0, 0x4 and 0x8, trigger at 0x10, team (TextBox7) at
         ' 0x12 and bind (TextBox6) at 0x14.
@@ -649,7 +659,8 @@ kil:
                 adjust = adjust + 1
             End If
         Next
-        Combo1.SelectedIndex = 0
+        ' When no entry is a teleporter the list is empty, and there is no position 0 to select.
+        If Combo1.Items.Count > 0 Then Combo1.SelectedIndex = 0
     End Sub
     Private Sub CreditsToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CreditsToolStripMenuItem.Click
         Form2.Show()

@@ -133,6 +133,11 @@ Public Class Form1Tests
         Assert.Equal(before, IO.File.ReadAllBytes(map))
 
         form.TextBox1.Text = "2"
+        form.TextBox5.Text = ""
+        Assert.NotEqual({"Done"}, Click(form.AddChunksToolStripMenuItem))
+        Assert.Equal(before, IO.File.ReadAllBytes(map))
+
+        form.TextBox5.Text = "-8.5"
         Assert.Equal({"Done"}, Click(form.AddChunksToolStripMenuItem))
         Dim expected(before.Length + &H10000 - 1) As Byte
         Array.Copy(before, expected, &H1480)
@@ -154,6 +159,10 @@ Public Class Form1Tests
         Open(MakeMap(7, 0, 8, 11))
         form.Button1.PerformClick()
         Assert.Equal({0L, 2L}, form.Combo1.Items.Cast(Of Long))
+
+        Open(MakeMap(0, 11))
+        form.Button1.PerformClick()
+        Assert.Empty(form.Combo1.Items)
     End Sub
 
     <Fact>
