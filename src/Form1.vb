@@ -27,7 +27,7 @@ Public Class Form1
         Next i
         i = 0
         For i = offsetdec To filelength - 1
-            secondpart(i) = bytearray(i)
+            secondpart(i - offsetdec) = bytearray(i)
         Next
         i = 0
         Dim writer As New System.IO.BinaryWriter(New System.IO.FileStream(path, System.IO.FileMode.OpenOrCreate, IO.FileAccess.Write, IO.FileShare.ReadWrite))
@@ -208,6 +208,7 @@ Public Class Form1
             End If
             back = back + 1
         End While
+        reader.Close()
     End Function
     Public Function ConvertToBin(ByVal tText) As String
 
@@ -562,8 +563,9 @@ Public Class Form1
         Application.Restart()
     End Sub
     ''' <summary>
-    ''' Writes the form's values into entry amount in place, at pos + amount * 32. A conversion
-    ''' error jumps to ho and skips the rest, and fields already written stay.
+    ''' Writes the form's values into entry amount in place, at pos + amount * 32. An error, such as
+    ''' a box that does not convert, jumps to ho, which closes the file and shows the error. Fields
+    ''' already written stay.
     ''' </summary>
     Private Function writey(ByVal amount As Long)
         On Error GoTo ho
@@ -594,6 +596,10 @@ Public Class Form1
         writer.BaseStream.Close()
         writer.Close()
 ho:
+        If Err.Number <> 0 Then
+            If writer IsNot Nothing Then writer.Close()
+            MsgBox(Err.Description, 16, "Error")
+        End If
     End Function
     Private Sub SaveCurrentToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveCurrentToolStripMenuItem.Click
         writey(Combo1.Text)
@@ -647,13 +653,14 @@ kil:
     End Function
     ''' <summary>
     ''' Keeps only entries whose trigger is 7 or 8. Setting Combo1.Text fires TextChanged, which
-    ''' reloads TextBox4 for entry i. adjust shifts the index to account for items already removed.
+    ''' reloads TextBox4 for the item at list position i - adjust, adjust being the count of items
+    ''' already removed. The item, not i, is the entry number, so an already filtered list works.
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim adjust As Long
         Dim i As Long
         For i = 0 To Combo1.Items.Count - 1
-            Combo1.Text = i
+            Combo1.Text = Combo1.Items(i - adjust)
             If TextBox4.Text <> 7 And TextBox4.Text <> 8 Then
                 Combo1.Items.RemoveAt(i - adjust)
                 adjust = adjust + 1
