@@ -16,7 +16,7 @@ Public Class Form1
     Dim realtagcount As Long
     Dim bytearray() As Byte
     Dim position As Long
-    Dim secmagic As Long
+    Dim mapmagic As Long
     Private Function addbytesfast(ByVal offsetdec As Long, ByVal addme As Byte, ByVal amount As Long, ByVal path As String)
         Dim filelength As Long = FileLen(path)
         Dim firstpart(offsetdec - 1) As Byte
@@ -106,28 +106,26 @@ Public Class Form1
     End Function
     ''' <summary>
     ''' Parses the header and tag index. 0x10 holds the index offset and 0x2C4 the start of the name
-    ''' table. Index pointers are stored with a magic added, and mapmagic (kept as secmagic) is
+    ''' table. Index pointers are stored with a magic added, and mapmagic is
     ''' subtracted to turn them into file offsets.
     ''' </summary>
     Private Function loadtagsfast()
-        Dim cardinalloop As Long = 0
-        Dim fakehaloloop As Double = 0
-        Dim fakehalooffset As String = sHexDecode("00")
+        Dim tagindex As Long = 0
+        Dim nameoffset As Double = 0
         Dim tagstart As Long = Load4Hex(16)
         Dim namestart As Long = Load4Hex(708)
-        Dim indexsize = Load4Hex(16) + &H20
+        Dim indexsize = tagstart + &H20
         Dim diff = Load4Hex(tagstart) - indexsize
         Dim FullTagOff = Load4Hex(&H14) + tagstart
         Dim indexmagic = Load4Hex(tagstart + 8) - diff
-        Dim mapmagic = Load4Hex(indexmagic + 8) - FullTagOff
-        Dim rtagcount As Long
+        mapmagic = Load4Hex(indexmagic + 8) - FullTagOff
+        Dim entryoffset As Long
         Dim tagname As String
         Dim sometag As String
         Dim tagclass
         Dim tagid
         Dim tagoffset
-        Dim tagmetaend
-        secmagic = mapmagic
+        Dim tagsize
         tagcount = Load4Hex(tagstart + 4)
         ' The index is a 0x20-byte header, then tagcount 12-byte class entries, then realtagcount
         ' 16-byte tag entries. With tagcount 100, the tag entries start at tagstart + 0x20 + 1200.
@@ -137,35 +135,35 @@ Public Class Form1
         ReDim TagTag(realtagcount - 1), Me.TagID(realtagcount - 1), Me.TagOffset(realtagcount - 1), TagMetaSize(realtagcount - 1), tagnames(realtagcount - 1)
         ' Each tag entry holds the class at +0, a value at +4, a pointer at +8 and a size at +12.
         ' The +8 pointer minus magic goes into TagOffset and the +4 value into TagID.
-        For rtagcount = RealTagOff To endtagoFf - 1 Step 16
+        For entryoffset = RealTagOff To endtagoFf - 1 Step 16
             ' Any non-null value works here. It only makes the Do Until below run at least once.
             tagname = "dont skip the fucking do until"
             ' The class is read little-endian, so its four characters are stored reversed in the
             ' file: bytes "rncs" give "scnr".
-            tagclass = sHexDecode(Hex(Load4Hex(rtagcount + 0)))
-            tagid = Load4Hex(rtagcount + 8) - mapmagic
-            tagmetaend = Load4Hex(rtagcount + 12)
-            tagoffset = Load4Hex(rtagcount + 4)
+            tagclass = sHexDecode(Hex(Load4Hex(entryoffset + 0)))
+            tagoffset = Load4Hex(entryoffset + 8) - mapmagic
+            tagsize = Load4Hex(entryoffset + 12)
+            tagid = Load4Hex(entryoffset + 4)
             If tagclass = "scnr" Then
-                sizetoedit = rtagcount + 12
+                sizetoedit = entryoffset + 12
             End If
             sometag = ""
-            ' Names are consecutive null-terminated strings in tag order. fakehaloloop is never
+            ' Names are consecutive null-terminated strings in tag order. nameoffset is never
             ' reset, so each name starts where the previous one ended, and the stored name keeps
             ' its Chr(0).
-            Do Until tagname = fakehalooffset
-                tagname = load1string(CLng(namestart + fakehaloloop))
+            Do Until tagname = vbNullChar
+                tagname = load1string(namestart + nameoffset)
                 sometag += tagname
-                fakehaloloop += 1
+                nameoffset += 1
             Loop
-            TagTag(cardinalloop) = tagclass
-            Me.TagID(cardinalloop) = tagoffset
-            tagnames(cardinalloop) = sometag
-            Me.TagOffset(cardinalloop) = tagid
-            TagMetaSize(cardinalloop) = tagmetaend
+            TagTag(tagindex) = tagclass
+            Me.TagID(tagindex) = tagid
+            tagnames(tagindex) = sometag
+            Me.TagOffset(tagindex) = tagoffset
+            TagMetaSize(tagindex) = tagsize
             sometag = ""
-            cardinalloop += 1
-        Next rtagcount
+            tagindex += 1
+        Next entryoffset
     End Function
     Private Function sHexEncode(ByRef sData As String) As String
         Dim sHex As String
@@ -409,12 +407,12 @@ Public Class Form1
                 End If
             Next
             ' In the scenario meta, +280 holds the entry count and +284 a pointer to the entries.
-            ' Subtracting secmagic turns the pointer into a file offset.
+            ' Subtracting mapmagic turns the pointer into a file offset.
             reader.BaseStream.Seek(TagOffset(position) + 280, IO.SeekOrigin.Begin)
             Dim a = reader.ReadInt32
             globalamount = a
             reader.BaseStream.Seek(TagOffset(position) + 284, IO.SeekOrigin.Begin)
-            pos = reader.ReadInt32 - secmagic
+            pos = reader.ReadInt32 - mapmagic
             Combo1.Items.Clear()
             For i = 0 To a - 1
                 Combo1.Items.Add(i)
@@ -547,9 +545,9 @@ Public Class Form1
         what3 = what3 + TextBox1.Text
         writer.BaseStream.Seek(TagOffset(position) + 280, IO.SeekOrigin.Begin)
         writer.Write(what3)
-        ' This reverses the load step: file offset plus secmagic.
+        ' This reverses the load step: file offset plus mapmagic.
         writer.BaseStream.Seek(TagOffset(position) + 284, IO.SeekOrigin.Begin)
-        Dim what8 As Integer = lenoffile + secmagic
+        Dim what8 As Integer = lenoffile + mapmagic
         writer.Write(what8)
         writer.BaseStream.Close()
         writer.Close()
