@@ -457,23 +457,23 @@ Public Class Form1
         If TextBox1.Text = "" Then Exit Sub
         On Error Resume Next
         checkcdcd(open.FileName)
-        Dim inrad As Long
-        Dim meh(globalamount * 32 - 1) As Byte
+        Dim growth As Long
+        Dim entries(globalamount * 32 - 1) As Byte
         Dim lenoffile As Integer
-        Dim cravngs As Long
+        Dim templateoffset As Long
         lenoffile = FileLen(open.FileName)
-        cravngs = Combo1.Text * 32
+        templateoffset = Combo1.Text * 32
         Dim reader As New System.IO.BinaryReader(New System.IO.FileStream(open.FileName, System.IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
         Dim writer As New System.IO.BinaryWriter(New System.IO.FileStream(open.FileName, System.IO.FileMode.OpenOrCreate, IO.FileAccess.Write, IO.FileShare.ReadWrite))
         Dim reader2 As New System.IO.BinaryReader(New System.IO.FileStream(open.FileName, System.IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
-        Dim what As Integer
-        Dim what2 As Integer
-        Dim what3 As Integer
-        Dim what4 As Long
+        Dim size18 As Integer
+        Dim size1C As Integer
+        Dim newcount As Integer
+        Dim newend As Long
 
         ' The entry chosen in Combo1 is the template. Its bytes not overwritten below are copied
         ' unchanged.
-        reader2.BaseStream.Seek(pos + cravngs, IO.SeekOrigin.Begin)
+        reader2.BaseStream.Seek(pos + templateoffset, IO.SeekOrigin.Begin)
         newarray = reader2.ReadBytes(32)
 
         Dim c = ConvertToFloat(TextBox5.Text)
@@ -502,53 +502,53 @@ Public Class Form1
         Put2Hex(Strings.Left(Endian(Hex(h2)), 4), &H14)
 
         reader.BaseStream.Seek(pos, IO.SeekOrigin.Begin)
-        meh = reader.ReadBytes(globalamount * 32)
-        inrad = &H10000
-        what4 = FileLen(open.FileName) + inrad
+        entries = reader.ReadBytes(globalamount * 32)
+        growth = &H10000
+        newend = FileLen(open.FileName) + growth
         ' The old 0xCD run is zeroed. A run of the same length is then written to end at old
         ' length + 0x10000, which also extends the file.
         writer.BaseStream.Seek(lenoffile - cdcd, IO.SeekOrigin.Begin)
-        Dim celu As Byte = &H0
+        Dim zero As Byte = &H0
         For what5 As Long = 0 To cdcd - 1
-            writer.Write(celu)
+            writer.Write(zero)
         Next
-        writer.BaseStream.Seek(what4 - cdcd, IO.SeekOrigin.Begin)
-        Dim continuetheloop As Byte = &HCD
+        writer.BaseStream.Seek(newend - cdcd, IO.SeekOrigin.Begin)
+        Dim padbyte As Byte = &HCD
         For what5 As Long = 0 To cdcd - 1
-            writer.Write(continuetheloop)
+            writer.Write(padbyte)
         Next
 
         ' The moved block plus the copies, (globalamount + TextBox1) * 32 bytes, must stay below
         ' old length + 0x10000 - cdcd, where the new 0xCD run starts.
         writer.BaseStream.Seek(lenoffile, IO.SeekOrigin.Begin)
-        writer.Write(meh)
+        writer.Write(entries)
         For what5 As Long = 0 To TextBox1.Text - 1
             writer.Write(newarray)
         Next
         ' Header fields 0x18 and 0x1C each rise by the added 0x10000, and 0x8 gets the new file
         ' length.
         reader.BaseStream.Seek(&H18, IO.SeekOrigin.Begin)
-        what = reader.ReadInt32
-        what = what + inrad
+        size18 = reader.ReadInt32
+        size18 = size18 + growth
         writer.BaseStream.Seek(&H18, IO.SeekOrigin.Begin)
-        writer.Write(what)
+        writer.Write(size18)
         reader.BaseStream.Seek(&H1C, IO.SeekOrigin.Begin)
-        what2 = reader.ReadInt32
-        what2 = what2 + inrad
+        size1C = reader.ReadInt32
+        size1C = size1C + growth
         writer.BaseStream.Seek(&H1C, IO.SeekOrigin.Begin)
-        writer.Write(what2)
-        Dim zxc As Integer = lenoffile + inrad
+        writer.Write(size1C)
+        Dim newlength As Integer = lenoffile + growth
         writer.BaseStream.Seek(8, IO.SeekOrigin.Begin)
-        writer.Write(zxc)
+        writer.Write(newlength)
         reader.BaseStream.Seek(TagOffset(position) + 280, IO.SeekOrigin.Begin)
-        what3 = reader.ReadInt32
-        what3 = what3 + TextBox1.Text
+        newcount = reader.ReadInt32
+        newcount = newcount + TextBox1.Text
         writer.BaseStream.Seek(TagOffset(position) + 280, IO.SeekOrigin.Begin)
-        writer.Write(what3)
+        writer.Write(newcount)
         ' This reverses the load step: file offset plus mapmagic.
         writer.BaseStream.Seek(TagOffset(position) + 284, IO.SeekOrigin.Begin)
-        Dim what8 As Integer = lenoffile + mapmagic
-        writer.Write(what8)
+        Dim entriesaddress As Integer = lenoffile + mapmagic
+        writer.Write(entriesaddress)
         writer.BaseStream.Close()
         writer.Close()
         reader2.BaseStream.Close()
