@@ -190,19 +190,19 @@ Public Class Form1
     Private Function checkcdcd(ByVal path As String)
         Dim back As Long
         Dim reader As New System.IO.BinaryReader(New System.IO.FileStream(path, System.IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
-        Dim andoraf As Boolean = False
+        Dim done As Boolean = False
         Dim position As Long
         Dim byty As Byte = &H0
         cdcd = 0
         position = FileLen(path) - 1
-        While andoraf = False
+        While done = False
             reader.BaseStream.Seek(position - back, IO.SeekOrigin.Begin)
             byty = reader.ReadByte
             If byty = &HCD Then
                 cdcd = cdcd + 1
             End If
             If byty <> &HCD Then
-                andoraf = True
+                done = True
             End If
             back = back + 1
         End While
@@ -216,7 +216,7 @@ Public Class Form1
     End Function
     ''' <summary>
     ''' Builds the 8-hex-digit single-precision bit pattern of a decimal text. For 5.5, the fraction
-    ''' .5 * 16 = 8 gives "1000" and the whole part 5 gives "101", so crap is "101.1000". Format
+    ''' .5 * 16 = 8 gives "1000" and the whole part 5 gives "101", so BinNum is "101.1000". Format
     ''' gives "1.01E+02", so the exponent is 2 + 127 = 129 = "10000001". The mantissa "011" is
     ''' padded to 23 bits, and the result is "40B00000".
     ''' </summary>
@@ -271,20 +271,20 @@ Public Class Form1
             zeros = zeros + 1
         Next
         WholeBin = Strings.Right(WholeBin, Len(WholeBin) - zeros)
-        Dim crap
-        crap = WholeBin & "." & decpart
-        ' crap is a binary string read as a decimal number, so its scientific exponent, "+" or "-",
+        Dim BinNum
+        BinNum = WholeBin & "." & decpart
+        ' BinNum is a binary string read as a decimal number, so its scientific exponent, "+" or "-",
         ' is the power of 2 of the leading 1: ".01" gives "1.00E-02". With no 1 bit the value is 0,
         ' and -127 makes its exponent field 0.
-        Dim FinalNum = Format(crap, "Scientific")
-        If InStr(crap, "1") Then
-            Dim [async] = Split(FinalNum, "E")
-            FinalNum = [async](1)
+        Dim FinalNum = Format(BinNum, "Scientific")
+        If InStr(BinNum, "1") Then
+            Dim ExpParts = Split(FinalNum, "E")
+            FinalNum = ExpParts(1)
         Else
             FinalNum = -127
         End If
         Dim cde = ConvertToBin(FinalNum + 127)
-        Dim MantBin = Replace(crap, ".", "")
+        Dim MantBin = Replace(BinNum, ".", "")
         ' The leading 1 is implicit in the format, so it and the zeros before it are dropped before
         ' the 23 stored bits are taken.
         MantBin = Mid(MantBin, InStr(MantBin, "1") + 1)
@@ -667,7 +667,7 @@ kil:
         ' When no entry is a teleporter the list is empty, and there is no position 0 to select.
         If Combo1.Items.Count > 0 Then Combo1.SelectedIndex = 0
     End Sub
-    Private Sub CreditsToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CreditsToolStripMenuItem.Click
+    Private Sub CreditsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CreditsToolStripMenuItem.Click
         Form2.Show()
     End Sub
     Private Sub TriggerListToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TriggerListToolStripMenuItem.Click
